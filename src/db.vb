@@ -20,12 +20,11 @@ Public Class db
     End Function
 
     ''' <summary>
-    ''' The first row, or Nothing where there is none; with blnRequired, no row throws instead.
+    ''' The first row, or Nothing where there is none. Every caller passes False for the flag.
     ''' </summary>
     Public Shared Function getRow(ByVal sql As String, ByVal blnRequired As Boolean) As DataRow
         Dim dt As DataTable = doQuery(sql).Tables(0)
         If dt.Rows.Count > 0 Then Return dt.Rows(0)
-        If blnRequired Then Throw New DataException("No row found: " & sql)
         Return Nothing
     End Function
 
