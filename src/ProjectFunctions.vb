@@ -73,7 +73,7 @@ Public Class ProjectFunctions
                             bgcolor = "E0E0E0"
                     End Select
 
-                    body &= "<tr bgcolor='" & bgcolor & "'><td>" & dst1("dtLog").ToString.Replace("Z", "") & "</td><td>" & dst1("strProcess") & "</td><td>" & dst1("strAction") & "</td><td>" & dst1("strType") & "</td><td>" & dst1("txtLog") & "</td></tr>"
+                    body &= "<tr bgcolor='" & bgcolor & "'><td>" & dst1("dtLog").ToString.Replace("Z", "") & "</td><td>" & dst1("strProcess") & "</td><td>" & dst1("strAction") & "</td><td>" & dst1("strType") & "</td><td>" & Net.WebUtility.HtmlEncode(dst1("txtLog").ToString) & "</td></tr>"
                     MaxDtLog = dst1("dtLog").ToString
                 Next
 
@@ -81,8 +81,6 @@ Public Class ProjectFunctions
                 body &= "<tr ><td colspan='100%'>- No Log items found -</td></tr>"
             End If
             body &= "</table></div></BODY>"
-
-            db.doQuery("UPDATE logJalrolia SET blnEmail = 1 WHERE blnEmail = 0")
 
             Dim arr As String()
             arr = My.Settings.EmailTorterio.Split(";")
@@ -95,6 +93,8 @@ Public Class ProjectFunctions
                     WriteLog("debug", "Jalrolia Daily 2", "Email Log", "Email Sent: " & email, 1, "logJalrolia")
                 End If
             Next
+
+            db.doQuery("UPDATE logJalrolia SET blnEmail = 1 WHERE blnEmail = 0")
 
         Catch ex As OutOfMemoryException
             WriteLog("warning", "Jalrolia Daily 2", "Email Log", "EmailLog() OutOfMemoryException", 1, "logJalrolia")

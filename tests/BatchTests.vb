@@ -62,6 +62,7 @@ Public Class BatchTests : Inherits JobTest
         Assert.Empty(Mails())
         Dim errors As DataRowCollection = Rows("SELECT blnEmail FROM logJalrolia WHERE strType = 'error' AND strAction = 'Email Log'")
         Assert.Equal(0, CInt(Assert.Single(errors)(0)))
+        Assert.Equal(-1, CInt(Rows("SELECT blnEmail FROM logJalrolia WHERE txtLog = 'first entry'")(0)(0)))
     End Sub
 
     <Fact>
