@@ -157,12 +157,12 @@ Public Class ProjectFunctions
                 " LEFT OUTER JOIN dwdCustomer AS tShipTo ON fsrRequisition.strShipToAccount = tShipTo.strCustomerNo" +
                 " LEFT OUTER JOIN dwdCustomer AS tBillTo ON fsrRequisition.strBillToAccount = tBillTo.strCustomerNo" +
                 " WHERE (fsrRequestType.blnActive = 1) AND strStatus = 'Approved' AND (strInvoiceNumber IS NULL OR strInvoiceNumber = '') " +
-                "AND dtDate < '" & ENDDATE & "'" +
+                "AND dtDate < '" & ENDDATE.ToString("s") & "'" +
                 " ORDER BY fsrRequisition.dtDate DESC, mstUser.strUserName, fsrRequestType.strRequestType, " +
                 "fsrRequisition.strStatus, fsrRequisition.strBillToAccount, fsrRequisition.strShipToAccount"
                 )
 
-            If dst.Tables.Count > 0 Then
+            If dst.Tables(0).Rows.Count > 0 Then
                 body &= "<BODY><style>body{ font-family: Arial; color: #333333; font-size: 11px;}</style><div style='border: 1px solid black; width: 100%;'><table width='100%' cellpadding='2' cellspacing='1' border='0' style='border: 1px solid maroon;'><tr bgcolor='#E0E0E0'><th nowrap><b>Pink Slip Number</b></th><th>Requested By</th><th>Date</th><th>Bill-To Account</th><th>Ship-To Account</th><th>Request Type</th><th> Detail of Request</th><th> Contact </th><th>Manager Email Address</th><th>Alternative Manager Email Address</th><th> Executive Manager Email Address</th></tr>"
                 For Each dstRow As Object In dst.Tables(0).Rows
 

@@ -16,7 +16,14 @@ Public Class RequisitionTests : Inherits JobTest
                    "(3, 'PS-RECENT', 1, 1, CURRENT_DATE - 3, 'Approved', '', 2)")
         db.doQuery("INSERT INTO fsrItem (refRequisitionID, dblTotal) VALUES (1, 12.50)")
 
-        Start().btnEmailRequisitions.PerformClick()
+        ' A day-first culture, as on a server set to dd/MM/yyyy.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            Start().btnEmailRequisitions.PerformClick()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
 
         Dim mail As String = Assert.Single(Mails())
         Assert.Contains("To: accounts@company.example", mail)
