@@ -8,7 +8,7 @@ Public Class Export_Process
     Public SQL As String
     Public doProcess As Boolean
     Public isValid As Boolean
-    Public intRecordsTotal As Integer = 0 OrElse intRecordsExported = 0
+    Public intRecordsTotal As Integer = 0
     Public intRecordsExported As Integer
     Public PK As String()
     Public barProcess As ProgressBar

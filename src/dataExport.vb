@@ -19,7 +19,7 @@ Public Class dataExport
     Public Sub New(table As DataTable, filename As String, Optional ep As Export_Process = Nothing, Optional ProcessName As String = "Export Class")
         Me.Filename = filename
         Me.DT = table
-        intRecordsTotal = 0
+        intRecordsTotal = DT.Rows.Count
         intRecordsExported = 0
         intRecordsFail = DT.Rows.Count
         Me.ProcessName = ProcessName
@@ -48,12 +48,14 @@ Public Class dataExport
                 For dxx = 0 To DT.Columns.Count - 1 ' CREATE AND APPEND VALUES TO STRING
                     Output = dr(dxx).ToString ' get value from column
 
-                    ' These four characters are dropped from every value. For example, 5,000
-                    ' becomes 5000 and "A" becomes A.
+                    ' These five characters are dropped from every value, and line breaks become
+                    ' spaces. For example, 5,000 becomes 5000 and "A" becomes A.
                     Output = Output.Replace("""", "")
                     Output = Output.Replace(",", "")
                     Output = Output.Replace("%", "")
                     Output = Output.Replace(";", "")
+                    Output = Output.Replace(strDel, "")
+                    Output = Output.Replace(vbCrLf, " ").Replace(vbCr, " ").Replace(vbLf, " ")
 
                     sb.Append(START_Table & Output & START_Table & strDel)
                 Next
@@ -70,6 +72,7 @@ Public Class dataExport
             End Try
         Next
         intRecordsExported = RowCount
+        intRecordsFail -= RowCount
 
         Try
             ' The whole file is built in memory and written once. Any existing file is

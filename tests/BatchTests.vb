@@ -71,7 +71,7 @@ Public Class BatchTests : Inherits JobTest
         db.doQuery("TRUNCATE TABLE dwdProduct")
         db.doQuery("TRUNCATE TABLE dwfOnconPromo")
         db.doQuery("TRUNCATE TABLE dwfOffconPromo")
-        db.doQuery("INSERT INTO dwdCustomer VALUES ('C2', 'Pub Two', 'South'), ('C1', 'Bar, ""One""', 'North')")
+        db.doQuery("INSERT INTO dwdCustomer VALUES ('C2', 'Pub Two', 'South'), ('C1', 'Bar, ""One""', 'North'), ('C3', 'Inn|Three' || chr(13) || chr(10) || 'Upstairs', 'East')")
         db.doQuery("INSERT INTO dwdProduct VALUES ('P1', 'Gin 40%', 'Brand1')")
         db.doQuery("INSERT INTO dwfOnconPromo (strCustomerNo, strBrand, strType, strDatePromo) VALUES ('C1', 'Brand1', 'Tasting', '20200101'), ('C1', 'Brand1', 'Tasting', '29991231')")
 
@@ -80,7 +80,7 @@ Public Class BatchTests : Inherits JobTest
         For Each name As String In {"pda_crm.csv", "exposure_pda_crm.csv", "pda_prod.csv", "PlannedPromotions.csv"}
             Assert.Equal(File.ReadAllText(AppDomain.CurrentDomain.BaseDirectory & "Exports\" & name), File.ReadAllText(ADM & name))
         Next
-        Assert.Equal({"strCustomerNo|strCustomerName|strRegionDesc2", "C1|Bar One|North", "C2|Pub Two|South"}, File.ReadAllLines(ADM & "pda_crm.csv"))
+        Assert.Equal({"strCustomerNo|strCustomerName|strRegionDesc2", "C1|Bar One|North", "C2|Pub Two|South", "C3|InnThree Upstairs|East"}, File.ReadAllLines(ADM & "pda_crm.csv"))
         Assert.Equal({"strProdCode|strProductDesc|strBrand", "P1|Gin 40|Brand1"}, File.ReadAllLines(ADM & "pda_prod.csv"))
         Assert.Equal({"strChannel|strCustomerNo|strBrand|strPromotion|strDatePromo", "Oncon|C1|Brand1|Tasting|29991231"}, File.ReadAllLines(ADM & "PlannedPromotions.csv"))
         Assert.Contains(Log(), Function(l) l = "AdvPDA CRM | File Upload | File uploaded to " & ADM & "pda_crm.csv")
