@@ -70,8 +70,8 @@ Public Class OnconPromo_Process : Inherits Process
     End Sub
 
     ''' <summary>
-    ''' Runs stored query 27 (update), then 28 (insert). An exception in either is caught and
-    ''' nothing is logged.
+    ''' Runs stored query 27 (update), then 28 (insert). A failure in either is logged as a warning
+    ''' with its stack trace, and the next step still runs.
     ''' </summary>
     Public Sub ProcessDW()
 
@@ -84,6 +84,7 @@ Public Class OnconPromo_Process : Inherits Process
             db.doQuery(rst.Item("memQuery"))
             WriteLog("info", Name, "Process DataWarehouse", db.intRows & " record(s) Updated.", 0, "stgJalroliaLog")
         Catch ex As Exception
+            WriteLog("warning", Name, "Process DataWarehouse", ex.Message & " :: " & ex.StackTrace, 0, "stgJalroliaLog")
         End Try
 
         'Insert new records
@@ -92,6 +93,7 @@ Public Class OnconPromo_Process : Inherits Process
             db.doQuery(rst.Item("memQuery"))
             WriteLog("info", Name, "Process DataWarehouse", db.intRows & " record(s) Inserted.", 0, "stgJalroliaLog")
         Catch ex As Exception
+            WriteLog("warning", Name, "Process DataWarehouse", ex.Message & " :: " & ex.StackTrace, 0, "stgJalroliaLog")
         End Try
 
     End Sub

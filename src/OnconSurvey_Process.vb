@@ -71,8 +71,8 @@ Public Class OnconSurvey_Process : Inherits Process
     End Sub
 
     ''' <summary>
-    ''' Runs stored query 23 (update), then 24 (insert). An exception in either is caught and
-    ''' nothing is logged.
+    ''' Runs stored query 23 (update), then 24 (insert). A failure in either is logged as a warning
+    ''' with its stack trace, and the next step still runs.
     ''' </summary>
     Public Sub ProcessDW()
 
@@ -85,6 +85,7 @@ Public Class OnconSurvey_Process : Inherits Process
             db.doQuery(rst.Item("memQuery"))
             WriteLog("info", Name, "Process DataWarehouse", db.intRows & " record(s) Updated.", 0, "stgJalroliaLog")
         Catch ex As Exception
+            WriteLog("warning", Name, "Process DataWarehouse", ex.Message & " :: " & ex.StackTrace, 0, "stgJalroliaLog")
         End Try
 
         'Insert new records
@@ -93,6 +94,7 @@ Public Class OnconSurvey_Process : Inherits Process
             db.doQuery(rst.Item("memQuery"))
             WriteLog("info", Name, "Process DataWarehouse", db.intRows & " record(s) Inserted.", 0, "stgJalroliaLog")
         Catch ex As Exception
+            WriteLog("warning", Name, "Process DataWarehouse", ex.Message & " :: " & ex.StackTrace, 0, "stgJalroliaLog")
         End Try
 
     End Sub
@@ -127,7 +129,7 @@ Public Class OnconSurvey_Process : Inherits Process
         Dim strSql = "INSERT INTO stgOnconSurvey (strCustomerNo, strCustomerName, strBrand, blnDistribution, dblRSP, blnDisplayBar, blnDisplayOptic, " &
         "blnDisplaySpeedRail, blnVisibleAccessories, blnVisibleClothing, blnVisibleMenu, blnVisibleSignage, " &
         "strDateSurveyed, blnBrandedWallsMirrors, blnLightBoxes, blnFridges, blnBrandArea, blnPlinth, blnPerfectServeTools) " &
-        "VALUES ('" & db.CleanString(dr(0)) & "', '" & db.CleanString(dr(1)) & "', '" & db.CleanString(dr(2)) & "', " & SqlNumber(dr(3)) & ", " & SqlNumber(dr(4)) & ", " & SqlNumber(dr(5)) & ", " &
+        "VALUES ('" & db.CleanString(dr(0)) & "', '" & dr(1) & "', '" & dr(2) & "', " & SqlNumber(dr(3)) & ", " & SqlNumber(dr(4)) & ", " & SqlNumber(dr(5)) & ", " &
         "0, 0, " &
         "0, " & SqlNumber(dr(6)) & ", 0, 0, " &
         "'" & db.CleanString(dr(13)) & "', " & SqlNumber(dr(7)) & ", " & SqlNumber(dr(8)) & ", " & SqlNumber(dr(9)) & ", " & SqlNumber(dr(10)) & ", " & SqlNumber(dr(11)) & ", " & SqlNumber(dr(12)) & ")"

@@ -81,11 +81,12 @@ Public Class RepCalls_Process
 
         'Update Records
         rst = db.getRow("SELECT * FROM sysQuery WHERE ID = 29", False)
-        ' An exception here is caught and nothing is logged, so the insert step still runs.
+        ' A failure here is logged as a warning, and the insert step still runs.
         Try
             db.doQuery(rst.Item("memQuery"))
             WriteLog("info", Name, "Process DataWarehouse", db.intRows & " record(s) Updated.", 0, "stgJalroliaLog")
         Catch ex As Exception
+            WriteLog("warning", Name, "Process DataWarehouse", ex.Message & " :: " & ex.StackTrace, 0, "stgJalroliaLog")
         End Try
 
         'Insert new records
@@ -94,6 +95,7 @@ Public Class RepCalls_Process
             db.doQuery(rst.Item("memQuery"))
             WriteLog("info", Name, "Process DataWarehouse", db.intRows & " record(s) Inserted.", 0, "stgJalroliaLog")
         Catch ex As Exception
+            WriteLog("warning", Name, "Process DataWarehouse", ex.Message & " :: " & ex.StackTrace, 0, "stgJalroliaLog")
         End Try
 
     End Sub

@@ -8,7 +8,7 @@ Public Class ImportTests : Inherits JobTest
             Case "Offcon Promo" : Return $"R{n},C{n},Shop {n},Brand{n},Promo {n},202612{10 + n}"
             Case "Offcon Survey" : Return $"C{n},O'Brien {n},P{n},Product {n},1,4.99,0,1,0,{n},1,0,0,20261201,1,0,1,0,1,0,1,0,1,0,0,1"
             Case "Oncon Promo" : Return $"Pub {n},C{n},North,Brand{n},$10,Tasting,Y,2,5.50,3,N,Y,Poster,202612{10 + n}"
-            Case "Oncon Survey" : Return $"C{n},Bar {n},SKU{n},1,8.50,1,0,1,0,1,0,1,0,20261205"
+            Case "Oncon Survey" : Return $"C{n},O'Bar {n},SKU{n},1,8.50,1,0,1,0,1,0,1,0,20261205"
             Case Else : Return $"20261201,Rep {n},{100 + n},South,1,2,3,4,5,6,7,Leave,Launch,1,2,3"
         End Select
     End Function
@@ -40,6 +40,23 @@ Public Class ImportTests : Inherits JobTest
         Assert.Contains(Log(), Function(l) l = name & " | File Import | Import Completed: {10/12 records imported}")
         Assert.False(File.Exists(AppDomain.CurrentDomain.BaseDirectory & "Imports\" & filename))
         Assert.Equal(intArchived + 1, archived())
+        Assert.All(Rows("SELECT * FROM " & tblDwf).Cast(Of DataRow), Sub(r) Assert.DoesNotContain("''", String.Join("|", r.ItemArray)))
+    End Sub
+
+    <Theory>
+    <InlineData("Oncon Promo", ADM & "OnPromoSurvey.csv", 27)>
+    <InlineData("Oncon Survey", ADM & "OnPremiseSurvey.csv", 23)>
+    <InlineData("Rep Calls", ADM & "eSalesCharter_CallsAndOrders.csv", 29)>
+    Public Sub AFailedWarehouseQueryIsLoggedAsAWarning(name As String, path As String, idUpdate As Integer)
+        PutFile(path, Lines(name, Ten))
+        db.doQuery("UPDATE sysQuery SET ID = -ID WHERE ID IN (" & idUpdate & ", " & idUpdate + 1 & ")")
+        Try
+            RunOnly(name)
+        Finally
+            db.doQuery("UPDATE sysQuery SET ID = -ID WHERE ID < 0")
+        End Try
+
+        Assert.Equal(2, Rows("SELECT * FROM logJalrolia WHERE strType = 'warning' AND strAction = 'Process DataWarehouse' AND strProcess = '" & name & "'").Count)
     End Sub
 
     <Fact>
