@@ -221,7 +221,7 @@ Public Class Process
         If intRecordsTotal > 0 Then
             ' Example: 1000 lines gives a maximum of 990. PerformStep stops at Maximum, so the
             ' last rows leave the bar full.
-            barProcess.Maximum = intRecordsTotal - 10
+            barProcess.Maximum = Math.Max(intRecordsTotal - 10, 1)
             barProcess.Value = 0
 
         End If
