@@ -74,7 +74,7 @@ Public Class SystemFunctions
         Dim dtCompany As Object = db.getRow("SELECT * FROM mstCompany WHERE CompanyID = 1", False)
         Dim dtPeriod As Object = db.getRow("SELECT * FROM mstPeriod WHERE strPeriod = '" & Date.Today.ToString("yyyyMM") & "'", False)
         If dtCompany("strFYStart") = "01" Then
-            Return New Date(dtPeriod("intFiscalYear"), 12, 1)
+            Return New Date(dtPeriod("intFiscalYear") - 1, 12, 1)
         Else
             Return New Date(dtPeriod("intFiscalYear") - 1, dtCompany("strFYEnd"), 1)
         End If
