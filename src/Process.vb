@@ -1,7 +1,5 @@
 Imports System.IO
-Imports System.Data.Sql
 Imports System.Data.SqlClient
-Imports System.Data.OleDb
 ''' <summary>
 ''' One import job. The staging, master, dwd and dwf table names are all derived from Name.
 ''' Subclasses supply the insert SQL.
@@ -122,7 +120,7 @@ Public Class Process
     End Sub
 
     Public Sub ImportLocalFile()
-        Dim file = Nothing
+        Dim file As FileIO.TextFieldParser
         Dim intRecord As Integer = 0
         Dim sql As String
         Dim errorFlag = False
@@ -136,7 +134,7 @@ Public Class Process
                 file.Delimiters = {","}
                 file.HasFieldsEnclosedInQuotes = True
             Case Else
-                WriteLog("error", name, "File Import", "Error reading record! Unsupported file type [" & fiImport.FullName & "]", 0, "stgJalroliaLog")
+                WriteLog("error", Name, "File Import", "Error reading record! Unsupported file type [" & fiImport.FullName & "]", 0, "stgJalroliaLog")
                 isValid = False
                 Exit Sub
         End Select
@@ -147,25 +145,25 @@ Public Class Process
         intRecord += 1
 
         ' A failing row is logged and skipped, and the loop goes on with the next row.
-        While Not file.endOfData And Not errorflag
+        While Not file.EndOfData And Not errorFlag
             Try
                 rec = file.ReadFields()
                 intRecord += 1
                 sql = sqlInsertStaging(rec)
                 db.doQuery(sql)
             Catch ex As InvalidCastException
-                WriteLog("warning", name, "File Import", "Invalid record: [" & ex.Message & "] {" & intRecord & "/" & intRecordsTotal & "}", 0, "stgJalroliaLog")
+                WriteLog("warning", Name, "File Import", "Invalid record: [" & ex.Message & "] {" & intRecord & "/" & intRecordsTotal & "}", 0, "stgJalroliaLog")
                 Continue While
             Catch ex As SqlException
                 If intRecord > 1 Then
-                    WriteLog("warning", name, "File Import", "Error reading record: [" & ex.Message & " :: " & sql & "] {" & intRecord & "/" & intRecordsTotal & "}", 0, "stgJalroliaLog")
+                    WriteLog("warning", Name, "File Import", "Error reading record: [" & ex.Message & " :: " & sql & "] {" & intRecord & "/" & intRecordsTotal & "}", 0, "stgJalroliaLog")
                 End If
                 Continue While
             Catch ex As FileIO.MalformedLineException
-                WriteLog("warning", name, "File Import", "Error reading record: Malformed data record! [" & ex.Message & "] {" & intRecord & "/" & intRecordsTotal & "}", 0, "stgJalroliaLog")
+                WriteLog("warning", Name, "File Import", "Error reading record: Malformed data record! [" & ex.Message & "] {" & intRecord & "/" & intRecordsTotal & "}", 0, "stgJalroliaLog")
                 Continue While
             Catch ex As Exception
-                WriteLog("error", name, "File Import", "Error reading record! [" & ex.Message & "] {" & intRecord & "/" & intRecordsTotal & "}", 0, "stgJalroliaLog")
+                WriteLog("error", Name, "File Import", "Error reading record! [" & ex.Message & "] {" & intRecord & "/" & intRecordsTotal & "}", 0, "stgJalroliaLog")
                 Continue While
             Finally
                 ' Runs for failed rows too, so the bar advances once per data row.
@@ -278,7 +276,6 @@ Public Class Process
             Dim dtPeriods As System.Data.DataSet
             dtPeriods = db.doQuery("SELECT " & strDateSelector & " as strPeriod FROM " & tblStaging & " GROUP BY " & strDateSelector & " ")
 
-            Dim dbp As New db
             For Each dt In dtPeriods.Tables(0).Rows
                 ' Apostrophes are doubled so period text cannot end the literal. Restricting to
                 ' blnDelete = 0 leaves already flagged rows untouched.
@@ -293,7 +290,6 @@ Public Class Process
     ''' still sees the old period rows.
     ''' </summary>
     Public Sub DeleteDW()
-        Dim dbp As New db
         db.doQuery("DELETE FROM " & tblDwf & " WHERE blnDelete = 1")
         WriteLog("info", Name, "Process DataWarehouse", db.intRows & " record(s) Deleted.", 0, "stgJalroliaLog")
     End Sub

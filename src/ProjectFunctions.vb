@@ -38,7 +38,6 @@ Public Class ProjectFunctions
         Dim SMTP As SmtpClient
         Dim FromEmail As String = ""
         Dim email As String
-        Dim subject As String
         Dim body As String
         Dim bgcolor As String
         SMTP = New SmtpClient(My.Settings.SMTPHost)
@@ -125,7 +124,6 @@ Public Class ProjectFunctions
         Dim MyMailMessage As MailMessage
         Dim FromEmail As String = ""
         Dim email As String
-        Dim subject As String
         Dim body As String
 
         SMTP = New SmtpClient(My.Settings.SMTPHost)
@@ -137,10 +135,9 @@ Public Class ProjectFunctions
         email = ""
 
 
-        Dim d As Date = Date.Now
-        Dim ENDDATE = d.AddDays(-14)
+        Dim ENDDATE = Date.Now.AddDays(-14)
 
-        If Date.Parse(Date.Now).DayOfWeek.ToString = "Monday" Then
+        If Date.Now.DayOfWeek = DayOfWeek.Monday Then
 
             dst = db.doQuery(
                 "SELECT fsrRequisition.RequisitionID, strPinkSlipNumber, mstUser.strUserName, fsrRequestType.strRequestType, " +
@@ -164,7 +161,7 @@ Public Class ProjectFunctions
 
             If dst.Tables(0).Rows.Count > 0 Then
                 body &= "<BODY><style>body{ font-family: Arial; color: #333333; font-size: 11px;}</style><div style='border: 1px solid black; width: 100%;'><table width='100%' cellpadding='2' cellspacing='1' border='0' style='border: 1px solid maroon;'><tr bgcolor='#E0E0E0'><th nowrap><b>Pink Slip Number</b></th><th>Requested By</th><th>Date</th><th>Bill-To Account</th><th>Ship-To Account</th><th>Request Type</th><th> Detail of Request</th><th> Contact </th><th>Manager Email Address</th><th>Alternative Manager Email Address</th><th> Executive Manager Email Address</th></tr>"
-                For Each dstRow As Object In dst.Tables(0).Rows
+                For Each dstRow As DataRow In dst.Tables(0).Rows
 
                     dr = db.getRow("SELECT fsrRequisition.RequisitionID, " +
                                 "ISNULL(fsrRequisition.refManagerID, '0') AS refManagerID, " +
@@ -200,7 +197,6 @@ Public Class ProjectFunctions
     Public Shared Sub CheckPeriods()
         'Checking periods to make sure theyre still up to date
         Dim dr As DataRow
-        Dim dSt As DataSet
 
         Dim P As Duodecimal
         Dim iDiff As Double

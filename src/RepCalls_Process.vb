@@ -77,7 +77,7 @@ Public Class RepCalls_Process
     ''' </summary>
     Public Sub ProcessDW()
         ''' MOVE DATA TO DATAWAREHOUSE
-        Dim db As New db, rst As DataRow
+        Dim rst As DataRow
 
         'Update Records
         rst = db.getRow("SELECT * FROM sysQuery WHERE ID = 29", False)

@@ -1,5 +1,3 @@
-Imports System.Net.Mail
-Imports System.Data.SqlClient
 Public Class SystemFunctions
     ''' <summary>
     ''' Picks the layout by length: 6 is yyyyMM, 8 yyyyMMdd, 12 yyyyMMddHHmm, 14 yyyyMMddHHmmss, and
