@@ -18,7 +18,7 @@ Public Class Process
 
     Public intRecordsTotal As Integer,
         intRecordsImported As Integer,
-        intRecordsIserted As Integer,
+        intRecordsInserted As Integer,
         intRecordsUpdated As Integer,
         intRecordsDeleted As Integer
 
@@ -43,7 +43,7 @@ Public Class Process
         Me.tblDwd = "dwd" & ID
         Me.tblDwf = "dwf" & ID
 
-        Me.intRecordsTotal = intRecordsImported = intRecordsIserted = intRecordsUpdated = intRecordsDeleted = 0
+        Me.intRecordsTotal = intRecordsImported = intRecordsInserted = intRecordsUpdated = intRecordsDeleted = 0
 
         Me.doProcess = True
         ' An empty key list splits into one empty string.

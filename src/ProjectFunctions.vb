@@ -47,14 +47,14 @@ Public Class ProjectFunctions
 
 
         dst = db.doQuery("SELECT logJalrolia.dtLog, logJalrolia.strType, logJalrolia.strProcess, logJalrolia.strAction, logJalrolia.txtLog, logJalrolia.strStamp FROM logJalrolia WHERE (logJalrolia.strType Not In ('warning','debug') OR strAction = 'ArchiveFile') AND blnEmail = 0 UNION ALL SELECT Max(logJalrolia.dtLog) AS dtLog, logJalrolia.strType, logJalrolia.strProcess, logJalrolia.strAction, CAST(COUNT(ID) AS varchar) AS txtLog, Max(logJalrolia.strStamp) AS strStamp FROM logJalrolia WHERE (logJalrolia.strType In ('warning') AND strAction <> 'ArchiveFile') AND blnEmail = 0 GROUP BY logJalrolia.strType, logJalrolia.strProcess, logJalrolia.strAction ORDER BY strStamp")
-        Dim dst1 As DataRow
+        Dim drLog As DataRow
 
         body = "<BODY><style>body{ font-family: Arial; color: #333333; font-size: 11px;}</style><div style='border: 1px solid black; width: 100%;'><table width='100%' cellpadding='2' cellspacing='1' border='0' style='border: 1px solid maroon;'><tr bgcolor='#E0E0E0'><th nowrap><b>Date Time</b></th><th nowrap><b>Process</b></th><th nowrap><b>Action</b></th><th><b>Type</b></th><th><b>Log</b></th></tr>"
         Try
 
             If dst.Tables(0).Rows.Count > 0 Then
-                For Each dst1 In dst.Tables(0).Rows
-                    Select Case dst1("strType")
+                For Each drLog In dst.Tables(0).Rows
+                    Select Case drLog("strType")
                         Case "error"
                             bgcolor = "FFC2B7"
                         Case "warning"
@@ -63,7 +63,7 @@ Public Class ProjectFunctions
                             bgcolor = "B7FFBC"
                         Case "info"
                             Try
-                                bgcolor = SystemFunctions.getHexColourString(dst1("strProcess"))
+                                bgcolor = SystemFunctions.getHexColourString(drLog("strProcess"))
 
                             Catch ex As Exception
                                 bgcolor = "E0E0E0"
@@ -72,8 +72,8 @@ Public Class ProjectFunctions
                             bgcolor = "E0E0E0"
                     End Select
 
-                    body &= "<tr bgcolor='" & bgcolor & "'><td>" & dst1("dtLog").ToString.Replace("Z", "") & "</td><td>" & dst1("strProcess") & "</td><td>" & dst1("strAction") & "</td><td>" & dst1("strType") & "</td><td>" & Net.WebUtility.HtmlEncode(dst1("txtLog").ToString) & "</td></tr>"
-                    MaxDtLog = dst1("dtLog").ToString
+                    body &= "<tr bgcolor='" & bgcolor & "'><td>" & drLog("dtLog").ToString.Replace("Z", "") & "</td><td>" & drLog("strProcess") & "</td><td>" & drLog("strAction") & "</td><td>" & drLog("strType") & "</td><td>" & Net.WebUtility.HtmlEncode(drLog("txtLog").ToString) & "</td></tr>"
+                    MaxDtLog = drLog("dtLog").ToString
                 Next
 
             Else
@@ -119,7 +119,7 @@ Public Class ProjectFunctions
 
 
     End Sub
-    Public Shared Sub EmailUnIinvoicedRequisitions()
+    Public Shared Sub EmailUninvoicedRequisitions()
         Dim SMTP As SmtpClient
         Dim MyMailMessage As MailMessage
         Dim FromEmail As String = ""

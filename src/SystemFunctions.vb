@@ -95,11 +95,11 @@ Public Class SystemFunctions
     ''' The same text always gives the same colour. Example: "A" gives 66·π·100000 = 20734511.51…,
     ''' which uses "207345" and gives "#D2ECDE".
     ''' </summary>
-    Public Shared Function getHexColourString(strSting As String) As String
+    Public Shared Function getHexColourString(strText As String) As String
         ' Starting at 1 keeps the product at least 314159, so even an empty string has the six
         ' digits getHexColour needs.
         Dim dblTime As Double = 1
-        For Each ch As Char In strSting.ToCharArray
+        For Each ch As Char In strText.ToCharArray
             dblTime += Asc(ch)
         Next
         dblTime = dblTime * Math.PI * 100000

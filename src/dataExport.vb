@@ -45,8 +45,8 @@ Public Class dataExport
         ' WIRTE RECORDS
         For Each dr As DataRow In DT.Rows
             Try
-                For dxx = 0 To DT.Columns.Count - 1 ' CREATE AND APPEND VALUES TO STRING
-                    Output = dr(dxx).ToString ' get value from column
+                For intColumn = 0 To DT.Columns.Count - 1 ' CREATE AND APPEND VALUES TO STRING
+                    Output = dr(intColumn).ToString ' get value from column
 
                     ' These five characters are dropped from every value, and line breaks become
                     ' spaces. For example, 5,000 becomes 5000 and "A" becomes A.

@@ -222,7 +222,7 @@ Public Class frmMain
     End Sub
 
     Private Sub btnEmailRequisitions_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEmailRequisitions.Click
-        ProjectFunctions.EmailUnIinvoicedRequisitions()
+        ProjectFunctions.EmailUninvoicedRequisitions()
     End Sub
 
 End Class
